@@ -6,6 +6,9 @@ Public Class frmMain
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
+        ' Fonts for the score and the popups
+        myScoreFont = New Font("Arial", 14, FontStyle.Bold)
+        myPopUpScoreFont = New Font("Arial", 8, FontStyle.Regular)
     End Sub
 
     ' You rock stuff
@@ -66,7 +69,9 @@ Public Class frmMain
 
 
     Public Shared Sub Main()
-        System.Windows.Forms.Application.Run(frmMain)
+        ' GameLoop paces the ticks and runs the window's events until it is closed
+        frmMain.Show()
+        frmMain.GameLoop()
     End Sub
 
 #Region " Public Functions "
@@ -123,6 +128,12 @@ Public Class frmMain
 
         ' Add point to path
         SetYouPoint(X, Y)
+    End Sub
+
+    Public Sub SetYouPoint(ByVal X As Integer, ByVal Y As Integer)
+        ' Move you to the cell, and the last path point with you in pixels
+        myYou = New Point(X, Y)
+        myPath(myPathAt) = New Point(X * myScaling, Y * myScaling)
     End Sub
 
     Public Sub GameLoop()
