@@ -6,9 +6,10 @@ Public Class frmMain
         'This call is required by the Windows Form Designer.
         InitializeComponent()
 
-        ' Fonts for the score and the popups
+        ' Fonts for the score and the popups, and the one scores window with the table from scores.ztt
         myScoreFont = New Font("Arial", 14, FontStyle.Bold)
         myPopUpScoreFont = New Font("Arial", 8, FontStyle.Regular)
+        myFrmScores = New frmScores
     End Sub
 
     ' You rock stuff

@@ -10,7 +10,7 @@ Public Class GameTests
             Sub()
                 ticks += 1
                 Try
-                    board = Application.OpenForms("frmMain")
+                    board = Global.Crossover.My.MyProject.Forms.frmMain
                     If ticks = 1 Then
                         board.mnuEasy.PerformClick()
                         start = You(board)

@@ -30,6 +30,14 @@ Module Probe
         game.GetType().GetMethod("OnKeyDown", Hidden).Invoke(game, New Object() {New KeyEventArgs(key)})
     End Sub
 
+    ''' <summary>Ticks until the game stops, as a player who steers no more.</summary>
+    Sub RunOff(ByVal game As frmMain)
+        For i As Integer = 1 To 500
+            If Field(game, "mySpeed") = 0 Then Return
+            Tick(game)
+        Next
+    End Sub
+
     Function You(ByVal game As frmMain) As Point
         Return Field(game, "myYou")
     End Function
