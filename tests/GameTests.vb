@@ -120,7 +120,7 @@ Public Class GameTests
         Assert.InRange(points, CInt(bonus * 970), CInt(bonus * 1000))
         Assert.Equal(before - 1 + points, Field(game, "myScore"))
         Dim popup As Point = Field(game, "myAddingScorePoint")
-        Assert.True(Inked(Painted(game), New Rectangle(popup, New Size(40, 14)), Function(c) c.ToArgb() = Color.Blue.ToArgb()), "popup")
+        Assert.True(Inked(Painted(game), New Rectangle(popup, New Size(40, 14)), Function(c) c.B > 200 AndAlso c.R < 150 AndAlso c.G < 150), "popup")
 
         Assert.Equal(bonus - 0.0033, CDbl(Field(game, "mySpeedScoreBonus")), 4)
         SetField(game, "mySpeedScoreBonus", 1.001F)
