@@ -1,4 +1,3 @@
-Imports System.IO
 
 Public Class ScoresTests
     ReadOnly ScoresFile As String = Path.Combine(AppPath(), "scores.ztt")
