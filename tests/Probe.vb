@@ -30,6 +30,10 @@ Module Probe
         game.GetType().GetMethod("OnKeyDown", Hidden).Invoke(game, New Object() {New KeyEventArgs(key)})
     End Sub
 
+    Sub PressEnter(ByVal box As TextBox)
+        GetType(Control).GetMethod("OnKeyPress", Hidden).Invoke(box, New Object() {New KeyPressEventArgs(ChrW(Keys.Enter))})
+    End Sub
+
     ''' <summary>Ticks until the game stops, as a player who steers no more.</summary>
     Sub RunOff(ByVal game As frmMain)
         For i As Integer = 1 To 500

@@ -1,4 +1,3 @@
-
 Public Class ScoresTests
     ReadOnly ScoresFile As String = Path.Combine(AppPath(), "scores.ztt")
 
@@ -10,10 +9,6 @@ Public Class ScoresTests
     Private Function ScoresOf(ByVal game As frmMain) As frmScores
         Return Field(game, "myFrmScores")
     End Function
-
-    Private Sub PressEnter(ByVal box As TextBox)
-        GetType(Control).GetMethod("OnKeyPress", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, New Object() {New KeyPressEventArgs(ChrW(Keys.Enter))})
-    End Sub
 
     <Fact>
     Public Sub LeavingTheBoardEndsTheGameAndOpensHighScores()
