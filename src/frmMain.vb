@@ -190,6 +190,9 @@ Public Class frmMain
 #Region " Private Functions "
 
     Private Sub frmMain_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+        ' NewGame calls with no sender; the window's own resizes (minimize, restore) keep a running game
+        If sender IsNot Nothing And mySpeed <> 0 Then Return
+
         ' Create Game Memory Map
         ReDim myMap((ClientSize.Width - 1) / 2, (ClientSize.Height - 1) / 2)
 

@@ -94,6 +94,15 @@ Public Class GameTests
         Assert.Equal(3, path.Length - 1)
         Assert.Equal(New Point((start.X - 4) * 2, start.Y * 2), path(2))
         Assert.Equal(New Point((start.X - 4) * 2, (start.Y + 2) * 2), path(3))
+
+        ' minimize and restore mid-game: the trail, the map and where you are stay
+        game.WindowState = FormWindowState.Minimized
+        Application.DoEvents()
+        game.WindowState = FormWindowState.Normal
+        Application.DoEvents()
+        Assert.Equal(New Point(start.X - 4, start.Y + 2), You(game))
+        Assert.Equal(path, Field(game, "myPath"))
+        Assert.Equal(1, CType(Field(game, "myMap"), Integer(,))(start.X - 4, start.Y + 2))
         game.Dispose()
     End Sub
 
