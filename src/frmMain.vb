@@ -331,6 +331,7 @@ Public Class frmMain
                 myMap(myYou.X, myYou.Y) += 1
             Else
                 EndGame()
+                Return
             End If
         Next
 
@@ -345,6 +346,7 @@ Public Class frmMain
 
     Private Sub frmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         Dim myMaxSpeedScoreBonusString As String
+        Dim myCrossPen As New Pen(Color.LightGray, myScaling), myPathPen As New Pen(Color.Black, myScaling)
 
         ' Clear Area
         e.Graphics.Clear(Color.White)
@@ -358,21 +360,21 @@ Public Class frmMain
             16 _
             )
         e.Graphics.DrawLine( _
-            New Pen(Color.LightGray, myScaling), _
+            myCrossPen, _
             0, _
             myYou.Y * myScaling, _
             ClientSize.Width, _
             myYou.Y * myScaling _
             )
         e.Graphics.DrawLine( _
-            New Pen(Color.LightGray, myScaling), _
+            myCrossPen, _
             myYou.X * myScaling, _
             0, _
             myYou.X * myScaling, _
             ClientSize.Height _
             )
         e.Graphics.DrawLines( _
-            New Pen(Color.Black, myScaling), _
+            myPathPen, _
             myPath _
             )
         e.Graphics.FillEllipse( _
@@ -422,6 +424,8 @@ Public Class frmMain
                     )
             End If
         End If
+
+        myCrossPen.Dispose() : myPathPen.Dispose()
     End Sub
 
     Private Sub mnuExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExit.Click

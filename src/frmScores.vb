@@ -91,6 +91,7 @@ Public Class frmScores
             e.Graphics.DrawString(myScoreNames(i), f, Brushes.Black, 16, i * 14)
             e.Graphics.DrawString(myScoreScores(i), f, Brushes.Black, Me.ClientSize.Width - 100, i * 14)
         Next i
+        f.Dispose()
     End Sub
 
     Private Sub txtName_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtName.KeyPress
