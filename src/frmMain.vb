@@ -114,9 +114,8 @@ Public Class frmMain
         If Math.Abs(Amount) > 1 Then
             ' Show popup score
             myAddingScore = Amount
-            ' Map cells are doubled to pixels to match myScaling.
-            myAddingScorePoint.X = myYou.X * 2
-            myAddingScorePoint.Y = myYou.Y * 2
+            myAddingScorePoint.X = myYou.X * myScaling
+            myAddingScorePoint.Y = myYou.Y * myScaling
             ' The popup stays up for as many milliseconds as the points it shows.
             myAddingScoreTime = System.Environment.TickCount + Amount
         End If
@@ -194,7 +193,7 @@ Public Class frmMain
         If sender IsNot Nothing And mySpeed <> 0 Then Return
 
         ' Create Game Memory Map
-        ReDim myMap((ClientSize.Width - 1) / 2, (ClientSize.Height - 1) / 2)
+        ReDim myMap((ClientSize.Width - 1) / myScaling, (ClientSize.Height - 1) / myScaling)
 
         ' Create Background Bitmap
         myBackground = New Bitmap(GetMapWidth() + 1, GetMapHeight() + 1)
