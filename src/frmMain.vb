@@ -344,7 +344,7 @@ Public Class frmMain
     End Sub
 
     Private Sub frmMain_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
-        Dim myMaxSpeedScoreBonusString As String
+        Dim mySpeedScoreBonusString As String
         Dim myCrossPen As New Pen(Color.LightGray, myScaling), myPathPen As New Pen(Color.Black, myScaling)
 
         ' Clear Area
@@ -394,12 +394,12 @@ Public Class frmMain
             )
 
         ' A bonus of 3 shows as "+300%".
-        myMaxSpeedScoreBonusString = "+" & Math.Round(mySpeedScoreBonus * 100) & "%"
+        mySpeedScoreBonusString = "+" & Math.Round(mySpeedScoreBonus * 100) & "%"
         e.Graphics.DrawString( _
-            myMaxSpeedScoreBonusString, _
+            mySpeedScoreBonusString, _
             myPopUpScoreFont, _
             Brushes.Gray, _
-            ClientSize.Width - e.Graphics.MeasureString(myMaxSpeedScoreBonusString, myPopUpScoreFont).Width, _
+            ClientSize.Width - e.Graphics.MeasureString(mySpeedScoreBonusString, myPopUpScoreFont).Width, _
             0 _
             )
 
